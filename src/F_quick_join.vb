@@ -3,7 +3,7 @@ Imports System.Threading
 Public Class F_Quick_Join
     Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As Long
     Declare Function SetForegroundWindow Lib "user32" Alias "SetForegroundWindow" (ByVal hwnd As Long) As Long
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Long
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Long
     Public awhund_m As Long
     Public table0 As New DataTable
     Public table1 As New DataTable
@@ -14,6 +14,7 @@ Public Class F_Quick_Join
     Public myHwnd As Long
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Quick_Join" & " Ver.  " & My.Application.Info.Version.ToString
+        access_data_write()
         ' Looked up once, at load. Every later copy and Esc is sent to this window.
         myHwnd = FindWindow("XLMAIN", vbNullString)
         ' Keeps the form above the spreadsheet while ranges are selected there.
@@ -152,6 +153,7 @@ err3:
     Sub marge_ex()
         table0.Merge(table1)
         table0.Merge(table2)
+        Me.DataGridView1.DataSource = Nothing
         Me.DataGridView1.DataSource = table0
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

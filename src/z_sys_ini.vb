@@ -1,0 +1,23 @@
+Imports System.IO
+
+''' <summary>
+''' Reads sys.ini beside the program, one key=value a line.
+''' </summary>
+Module z_sys_ini
+
+    ''' <summary>
+    ''' Returns the value of key, or "" when the key or the file is missing.
+    ''' </summary>
+    Public Function get_sys_ini(ByVal key As String) As String
+        Dim path As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "sys.ini")
+        get_sys_ini = ""
+        If (File.Exists(path) = False) Then Exit Function
+        For Each line As String In File.ReadAllLines(path)
+            If (line.StartsWith(key & "=")) Then
+                get_sys_ini = line.Substring(key.Length + 1).Trim()
+                Exit Function
+            End If
+        Next
+    End Function
+
+End Module
