@@ -9,10 +9,10 @@ Module z_sys_ini
     ''' Returns the value of key, or "" when the key or the file is missing.
     ''' </summary>
     Public Function get_sys_ini(ByVal key As String) As String
-        Dim path As String = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "sys.ini")
+        Dim ini As String = Path.Combine(My.Application.Info.DirectoryPath, "sys.ini")
         get_sys_ini = ""
-        If (File.Exists(path) = False) Then Exit Function
-        For Each line As String In File.ReadAllLines(path)
+        If (File.Exists(ini) = False) Then Exit Function
+        For Each line As String In File.ReadAllLines(ini)
             If (line.StartsWith(key & "=")) Then
                 get_sys_ini = line.Substring(key.Length + 1).Trim()
                 Exit Function

@@ -1,5 +1,3 @@
-Imports Quick_Join
-
 ' One class, so the tests run one at a time: they share the clipboard, sys.ini and the open forms.
 Public Class QuickJoinTests
     Implements IDisposable
