@@ -28,10 +28,6 @@ Public Class QuickJoinTests
         Return f
     End Function
 
-    Private Shared Function IsOpen(ByVal t As Type) As Boolean
-        Return Application.OpenForms.Cast(Of Form)().Any(Function(x) x.GetType() Is t)
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             f.Close()
@@ -43,15 +39,15 @@ Public Class QuickJoinTests
     <InlineData("inf_f=False", True)>
     <InlineData(Nothing, True)>
     Public Sub Start_shows_version_and_information_screen_unless_inf_f_is_True(ByVal ini As String, ByVal shown As Boolean)
-        Dim path As String = System.IO.Path.Combine(ExeDir, "sys.ini")
-        Dim saved As String = File.ReadAllText(path)
+        Dim sysIni As String = Path.Combine(ExeDir, "sys.ini")
+        Dim saved As String = File.ReadAllText(sysIni)
         Try
-            If ini Is Nothing Then File.Delete(path) Else File.WriteAllText(path, ini & vbCrLf)
+            If ini Is Nothing Then File.Delete(sysIni) Else File.WriteAllText(sysIni, ini & vbCrLf)
             Dim f As F_Quick_Join = LoadMain()
             Assert.Equal("Quick_Join Ver.  " & Version, f.Text)
-            Assert.Equal(shown, IsOpen(GetType(F_inf)))
+            Assert.Equal(shown, Application.OpenForms.OfType(Of F_inf)().Any())
         Finally
-            File.WriteAllText(path, saved)
+            File.WriteAllText(sysIni, saved)
         End Try
     End Sub
 
