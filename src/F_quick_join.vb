@@ -1,9 +1,9 @@
 Imports System.IO
 Imports System.Threading
 Public Class F_Quick_Join
-    Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As Long
-    Declare Function SetForegroundWindow Lib "user32" Alias "SetForegroundWindow" (ByVal hwnd As Long) As Long
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Long
+    Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As IntPtr
+    Declare Function SetForegroundWindow Lib "user32" Alias "SetForegroundWindow" (ByVal hwnd As IntPtr) As Integer
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As IntPtr
     Public awhund_m As Long
     Public table0 As New DataTable
     Public table1 As New DataTable
@@ -11,7 +11,7 @@ Public Class F_Quick_Join
     Public ini_f1 As Boolean
     Public ini_f2 As Boolean
     Public excel_cb As String
-    Public myHwnd As Long
+    Public myHwnd As IntPtr
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Quick_Join" & " Ver.  " & My.Application.Info.Version.ToString
         access_data_write()
@@ -54,6 +54,7 @@ Public Class F_Quick_Join
 
             ''***********************追加データテーブルの作成
 
+            table1.Reset()
             table1.Columns.Add("P_Key")
             ' Column count comes from the first clipboard line only. For "k\ta\tb", UBound is 2,
             ' giving 1col1 and 1col2. A later row with more fields names a missing column and
@@ -92,6 +93,7 @@ Public Class F_Quick_Join
             ini_f1 = True
         Else
 
+            table2.Reset()
             table2.Columns.Add("P_Key")
             For col = 1 To cb_col_n()
                 table2.Columns.Add("2col" & col)
@@ -279,6 +281,7 @@ err3:
     End Sub
 
     Private Sub B_kekka_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_kekka.Click
+        If (Me.DataGridView1.RowCount = 0) Then Exit Sub
         dg_to_cb()
         Me.L_note.ForeColor = System.Drawing.Color.Green
         Me.L_note.Text = "結果データを貼付可能です"

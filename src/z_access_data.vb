@@ -11,12 +11,11 @@ Module z_access_data
 
     Public Sub access_data_write()
         If (Directory.Exists("\\files.example\Exact\sp_tool_open\sp_tool_data\") = True) Then
-            Dim sw As StreamWriter
             Try
-                sw = New StreamWriter("\\files.example\Exact\sp_tool_open\sp_tool_data\Exact_access.txt", True, Encoding.Default)
-                sw.WriteLine(Environ("ComputerName") & ",Exact, Ver. " & My.Application.Info.Version.ToString & "," & Now)
-                sw.Flush()
-                sw.Close()
+                Using sw As New StreamWriter("\\files.example\Exact\sp_tool_open\sp_tool_data\Exact_access.txt", True, Encoding.Default)
+                    sw.WriteLine(Environ("ComputerName") & ",Exact, Ver. " & My.Application.Info.Version.ToString & "," & Now)
+                    sw.Flush()
+                End Using
             Catch ex As Exception
                 Console.WriteLine("access_data_write　err!")
                 Console.WriteLine(ex.Message)

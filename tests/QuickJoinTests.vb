@@ -114,7 +114,7 @@ Public Class QuickJoinTests
     End Sub
 
     <Fact>
-    Public Sub Bad_ranges_are_refused_with_a_red_note()
+    Public Sub Bad_ranges_are_refused_with_a_red_note_and_can_be_given_again()
         Dim f As F_Quick_Join = LoadMain()
         Click(f.B1, "001" & vbTab & "a" & vbCrLf & vbTab & "b" & vbCrLf)
         Assert.Equal("エラー！" & Environment.NewLine & "データの先頭列に、データが入っていない行が存在します。", f.L_note.Text)
@@ -125,6 +125,9 @@ Public Class QuickJoinTests
         Click(f.B1, "001" & vbTab & "a" & vbCrLf & "001" & vbTab & "b" & vbCrLf)
         Assert.False(f.ini_f1)
         Assert.StartsWith("No.1のデータ先頭列は、同じデータが存在してはいけません。", f.L_note.Text)
+        Click(f.B1, Range1)
+        Assert.True(f.ini_f1)
+        Assert.Equal(4, f.DataGridView1.RowCount)
 
         f = LoadMain()
         Click(f.B1, Range1)
@@ -132,11 +135,18 @@ Public Class QuickJoinTests
         Assert.False(f.ini_f2)
         Assert.StartsWith("No.2のデータ先頭列は、同じデータが存在してはいけません。", f.L_note.Text)
         Assert.Equal(Drawing.Color.Red, f.L_note.ForeColor)
+        Click(f.B2, Range2)
+        Assert.True(f.ini_f2)
+        Assert.Equal(5, f.DataGridView1.RowCount)
     End Sub
 
     <Fact>
     Public Sub Buttons_out_of_order_only_show_a_note()
         Dim f As F_Quick_Join = LoadMain()
+        Clipboard.SetText(Range1)
+        f.B_kekka.PerformClick()
+        Assert.Equal(Range1, Clipboard.GetText())
+        Assert.NotEqual("結果データを貼付可能です", f.L_note.Text)
         Click(f.B2, Range2)
         Assert.Equal("No.1がまだ設定されていません", f.L_note.Text)
         Assert.False(f.ini_f1)
