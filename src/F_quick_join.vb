@@ -44,7 +44,7 @@ Public Class F_Quick_Join
         On Error GoTo err1
         Dim sr As StringReader = New StringReader(Clipboard.GetText)
         Dim col As Integer
-        Dim awhund() As String
+        Dim cells() As String
         Dim rowT As DataRow
         Dim rowT2 As DataRow
         Dim i As Integer
@@ -66,13 +66,13 @@ Public Class F_Quick_Join
             Do While (sr.Peek() > -1)
 
                 rowT = table1.NewRow
-                awhund = Split(sr.ReadLine(), vbTab)
+                cells = Split(sr.ReadLine(), vbTab)
                 ' Every value is stored wrapped in double quotes, e.g. 001 becomes "001", and the
                 ' result is copied back in that form.
-                rowT("P_Key") = """" & awhund(0) & """"
+                rowT("P_Key") = """" & cells(0) & """"
 
-                For i = 1 To UBound(awhund)
-                    rowT("1col" & i) = """" & awhund(i) & """"
+                For i = 1 To UBound(cells)
+                    rowT("1col" & i) = """" & cells(i) & """"
 
                 Next i
                 table1.Rows.Add(rowT)
@@ -103,11 +103,11 @@ Public Class F_Quick_Join
             Do While (sr.Peek() > -1)
 
                 rowT2 = table2.NewRow
-                awhund = Split(sr.ReadLine(), vbTab)
-                rowT2("P_Key") = """" & awhund(0) & """"
+                cells = Split(sr.ReadLine(), vbTab)
+                rowT2("P_Key") = """" & cells(0) & """"
 
-                For i = 1 To UBound(awhund)
-                    rowT2("2col" & i) = """" & awhund(i) & """"
+                For i = 1 To UBound(cells)
+                    rowT2("2col" & i) = """" & cells(i) & """"
 
                 Next i
                 table2.Rows.Add(rowT2)
@@ -163,20 +163,20 @@ err3:
     End Sub
     Sub cb_get1()
         Dim sr As StringReader = New StringReader(Clipboard.GetText)
-        Dim awhund() As String
+        Dim cells() As String
         Do While (sr.Peek() > -1)
-            awhund = Split(sr.ReadLine(), vbTab)
+            cells = Split(sr.ReadLine(), vbTab)
 
-            MsgBox(UBound(awhund))
+            MsgBox(UBound(cells))
         Loop
         sr.Close()
         Exit Sub
     End Sub
     Function cb_col_n()
         Dim sr As StringReader = New StringReader(Clipboard.GetText)
-        Dim awhund() As String
-        awhund = Split(sr.ReadLine(), vbTab)
-        cb_col_n = UBound(awhund)
+        Dim cells() As String
+        cells = Split(sr.ReadLine(), vbTab)
+        cb_col_n = UBound(cells)
         sr.Close()
     End Function
 
