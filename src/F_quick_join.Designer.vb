@@ -25,11 +25,11 @@ Partial Class F_Quick_Join
         Me.components = New System.ComponentModel.Container()
         Me.B1 = New System.Windows.Forms.Button()
         Me.B2 = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.B_restart = New System.Windows.Forms.Button()
         Me.DataGridView1 = New System.Windows.Forms.DataGridView()
         Me.L_note = New System.Windows.Forms.Label()
         Me.B_kekka = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.B_help = New System.Windows.Forms.Button()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -52,14 +52,14 @@ Partial Class F_Quick_Join
         Me.B2.Text = "No.２選択"
         Me.B2.UseVisualStyleBackColor = True
         '
-        'Button1
+        'B_restart
         '
-        Me.Button1.Location = New System.Drawing.Point(208, 3)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(53, 29)
-        Me.Button1.TabIndex = 6
-        Me.Button1.Text = "再設定"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.B_restart.Location = New System.Drawing.Point(208, 3)
+        Me.B_restart.Name = "B_restart"
+        Me.B_restart.Size = New System.Drawing.Size(53, 29)
+        Me.B_restart.TabIndex = 6
+        Me.B_restart.Text = "再設定"
+        Me.B_restart.UseVisualStyleBackColor = True
         '
         'DataGridView1
         '
@@ -90,28 +90,28 @@ Partial Class F_Quick_Join
         Me.B_kekka.Text = "結果取得"
         Me.B_kekka.UseVisualStyleBackColor = True
         '
-        'Button2
+        'B_help
         '
-        Me.Button2.Location = New System.Drawing.Point(381, 3)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(31, 29)
-        Me.Button2.TabIndex = 13
-        Me.Button2.Text = "H"
-        Me.ToolTip1.SetToolTip(Me.Button2, "Help")
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.B_help.Location = New System.Drawing.Point(381, 3)
+        Me.B_help.Name = "B_help"
+        Me.B_help.Size = New System.Drawing.Size(31, 29)
+        Me.B_help.TabIndex = 13
+        Me.B_help.Text = "H"
+        Me.ToolTip1.SetToolTip(Me.B_help, "Help")
+        Me.B_help.UseVisualStyleBackColor = True
         '
         'F_Quick_Join
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(418, 160)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.B_help)
         Me.Controls.Add(Me.B_kekka)
         Me.Controls.Add(Me.L_note)
         Me.Controls.Add(Me.DataGridView1)
         Me.Controls.Add(Me.B1)
         Me.Controls.Add(Me.B2)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.B_restart)
         Me.Name = "F_Quick_Join"
         Me.Text = "F_Quick_Join"
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
@@ -120,10 +120,10 @@ Partial Class F_Quick_Join
     End Sub
     Friend WithEvents B1 As System.Windows.Forms.Button
     Friend WithEvents B2 As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents B_restart As System.Windows.Forms.Button
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Friend WithEvents L_note As System.Windows.Forms.Label
     Friend WithEvents B_kekka As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents B_help As System.Windows.Forms.Button
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
 End Class

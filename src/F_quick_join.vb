@@ -12,7 +12,7 @@ Public Class F_Quick_Join
     Public ini_f2 As Boolean
     Public excel_cb As String
     Public myHwnd As IntPtr
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub F_Quick_Join_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Quick_Join" & " Ver.  " & My.Application.Info.Version.ToString
         access_data_write()
         ' Looked up once, at load. Every later copy and Esc is sent to this window.
@@ -158,7 +158,7 @@ err3:
         Me.DataGridView1.DataSource = Nothing
         Me.DataGridView1.DataSource = table0
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub B_restart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_restart.Click
         Application.Restart()
     End Sub
     Sub cb_get1()
@@ -287,7 +287,7 @@ err3:
         Me.L_note.Text = "結果データを貼付可能です"
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub B_help_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_help.Click
         F_help.Show()
     End Sub
 End Class

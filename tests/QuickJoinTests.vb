@@ -53,7 +53,7 @@ Public Class QuickJoinTests
 
     <Fact>
     Public Sub H_opens_help_screen_with_its_image()
-        LoadMain().Button2.PerformClick()
+        LoadMain().B_help.PerformClick()
         Dim help As F_help = Application.OpenForms.OfType(Of F_help)().Single()
         Assert.NotNull(help.PictureBox1.Image)
     End Sub
