@@ -184,18 +184,18 @@ err3:
     ''' False when any line starts with a tab, meaning its first cell, the key, is empty.
     ''' </summary>
     Function cb_chk()
-        Dim i As Object = True
+        Dim ok As Boolean = True
         Dim sr As StringReader = New StringReader(Clipboard.GetText)
         While (sr.Peek() > -1)
             If Strings.Left(sr.ReadLine(), 1) = vbTab Then
-                i = False
+                ok = False
                 Me.L_note.ForeColor = System.Drawing.Color.Red
                 Me.L_note.Text = "エラー！" & Environment.NewLine & "データの先頭列に、データが入っていない行が存在します。"
                 Exit While
             End If
         End While
         sr.Close()
-        cb_chk = i
+        cb_chk = ok
     End Function
 
     ''' <summary>
@@ -244,7 +244,6 @@ err3:
     Sub dg_to_cb()
         Dim i As Integer
         Dim j As Integer
-        Dim idx As String
         For i = 0 To (Me.DataGridView1.ColumnCount - 1)
             For j = 0 To (Me.DataGridView1.RowCount - 1)
                 Me.DataGridView1(i, j).Selected = True
@@ -252,10 +251,9 @@ err3:
         Next i
         Me.DataGridView1.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
         Clipboard.SetDataObject(Me.DataGridView1.GetClipboardContent)
-        idx = Clipboard.GetText
         ' Stored again as plain text with copy set to True, so the result stays on the clipboard
         ' after this program exits.
-        Clipboard.SetDataObject(idx, True)
+        Clipboard.SetDataObject(Clipboard.GetText, True)
     End Sub
     Private Sub test()
         Clipboard.SetDataObject(Me.DataGridView1.GetClipboardContent)
